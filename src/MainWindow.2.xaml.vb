@@ -260,12 +260,7 @@ Partial Public Class MainWindow
                                     ' still added, because removed entries are zeroed. For heights
                                     ' {0, 16, 24}, removing the 24 font gives 16, and with no
                                     ' fonts left the result is 0.
-                                    SndMaxHeight = SndFontMaxHeightArray.Max()
-                                    TB_Font_V_Space.Text = SndMaxHeight
-                                    TB_Font_V_Space_Text = "$define FontMaxPixels        " & TB_Font_V_Space.Text & vbCrLf
-                                    SndMaxWidth = SndFontMaxWidthArray.Max()
-                                    TB_Font_H_Space.Text = SndMaxWidth
-                                    TB_Font_H_Space_Text = "$define FontMaxSpace         " & TB_Font_H_Space.Text & vbCrLf
+                                    SetSndFontMaxValues()
                                 End If
 
                             End If
@@ -416,4 +411,97 @@ Partial Public Class MainWindow
         End If
     End Sub
 
+    ''' <summary>
+    ''' Removes every SND font: fresh arrays, one entry for each item of the list.
+    ''' </summary>
+    Public Sub ResetFontSnd()
+        ReDim SndFontAddedArray(CB_Font_SND.Items.Count - 1)
+        ReDim SndFontFileNameArray(CB_Font_SND.Items.Count - 1)
+        ReDim SndFontMaxHeightArray(CB_Font_SND.Items.Count - 1)
+        ReDim SndFontMaxWidthArray(CB_Font_SND.Items.Count - 1)
+        SndFontUsed = 0
+        SndMaxHeight = 0
+        SndMaxWidth = 0
+        CB_Font_SND_Text = ""
+        FontSndSystemIncludeText = ""
+        UpdateOutput()
+    End Sub
+
+    Public Sub ResetFontBdf()
+        ReDim BdfFontAddedArray(CB_Font_BDF.Items.Count - 1)
+        ReDim BdfFontFileNameArray(CB_Font_BDF.Items.Count - 1)
+        BdfFontUsed = 0
+        CB_Font_BDF_Text = ""
+        FontBdfSystemIncludeText = ""
+        UpdateOutput()
+    End Sub
+
+    Public Sub SetSndFontSystemIncludeIcSpecific()
+        FontSndSystemIncludeText = "Include                      " & """" & "TftLib\Fonts\FontSND_" & CB_EPD_IC.SelectedItem & ".inc" & """" & vbCrLf
+    End Sub
+
+    Public Sub SetBdfFontSystemIncludeIcSpecific()
+        FontBdfSystemIncludeText = "Include                      " & """" & "TftLib\Fonts\FontBDF_" & CB_EPD_IC.SelectedItem & ".inc" & """" & vbCrLf
+    End Sub
+
+    ''' <summary>
+    ''' Reads the numbers of every Data line of an SND font file in TftLib\Fonts\SND. The first
+    ''' line holds the glyph height in pixels; each further line is one glyph: its width, then its
+    ''' bytes column by column from the left, (height + 7) \ 8 bytes a column, bit 0 the top.
+    ''' </summary>
+    Private Function ReadSndFont(fileName As String) As List(Of Integer())
+        Dim font As New List(Of Integer())
+        For Each line As String In IO.File.ReadAllLines(IO.Path.Combine(FontFolder("SND"), fileName))
+            ' Text after an apostrophe is a comment. CInt reads decimal and &H hex numbers.
+            Dim code As String = line.Split("'"c)(0).Trim()
+            If code.StartsWith("Data", StringComparison.OrdinalIgnoreCase) Then
+                font.Add(code.Substring(4).Split(","c).Select(Function(number) CInt(number.Trim())).ToArray())
+            End If
+        Next
+        Return font
+    End Function
+
+    ''' <summary>
+    ''' Stores the height and the widest glyph of the selected SND font, then sets the spacing
+    ''' from the largest of the fonts added.
+    ''' </summary>
+    Public Sub GetSndFontMaxValues()
+        Dim font As List(Of Integer()) = ReadSndFont(CB_Font_SND.SelectedItem)
+        SndFontMaxHeightArray(CB_Font_SND.SelectedIndex) = font(0)(0)
+        SndFontMaxWidthArray(CB_Font_SND.SelectedIndex) = font.Skip(1).Max(Function(glyph) glyph(0))
+        SetSndFontMaxValues()
+    End Sub
+
+    Private Sub SetSndFontMaxValues()
+        SndMaxHeight = SndFontMaxHeightArray.Max()
+        TB_Font_V_Space.Text = SndMaxHeight
+        TB_Font_V_Space_Text = "$define FontMaxPixels        " & TB_Font_V_Space.Text & vbCrLf
+        SndMaxWidth = SndFontMaxWidthArray.Max()
+        TB_Font_H_Space.Text = SndMaxWidth
+        TB_Font_H_Space_Text = "$define FontMaxSpace         " & TB_Font_H_Space.Text & vbCrLf
+    End Sub
+
+    ''' <summary>
+    ''' The Add button clears the set for "None", removes a font already added, else adds it.
+    ''' </summary>
+    Private Function FontAddCaption(list As ComboBox, added As Byte()) As String
+        If list.SelectedIndex <= 0 Then
+            Return "Clear"
+        ElseIf added(list.SelectedIndex) = 1 Then
+            Return "Remove"
+        End If
+        Return "Add"
+    End Function
+
+    Public Sub CB_Font_SND_SelectionHandle() Handles CB_Font_SND.SelectionChanged
+        Button_Font_Add_SND.Content = FontAddCaption(CB_Font_SND, SndFontAddedArray)
+        UpdateOutput()
+    End Sub
+
+    Public Sub CB_Font_BDF_SelectionHandle() Handles CB_Font_BDF.SelectionChanged
+        Button_Font_Add_BDF.Content = FontAddCaption(CB_Font_BDF, BdfFontAddedArray)
+        UpdateOutput()
+    End Sub
+
 End Class
+

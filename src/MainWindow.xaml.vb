@@ -9,7 +9,7 @@ Partial Public Class MainWindow
     ''' This stays Nothing until assigned. Mutex is IDisposable, and only the thread that acquired
     ''' it may call ReleaseMutex.
     ''' </summary>
-    Private objMutex As Threading.Mutex
+    Private objMutex As System.Threading.Mutex
     Private version As Double
 
     Private TextBoxOutputText As String
@@ -258,5 +258,253 @@ Partial Public Class MainWindow
     Friend WithEvents CBox_Smooth As CheckBox
     Friend WithEvents CBox_HSpace As CheckBox
     Friend WithEvents CBox_VSpace As CheckBox
+
+    Private Sub Window_Loaded(sender As Object, e As RoutedEventArgs)
+        MainIncludeText = "Include                      " & """" & "TftLib\EPD_Main.inc" & """" & vbCrLf
+        CB_MCU.ItemsSource = New String() {"18F26K22", "18F46K22", "18F27K42", "18F47K42"}
+        CB_EPD_IC.ItemsSource = New String() {"SSD1680", "SSD1681", "SSD1675", "UC8151", "IL0373"}
+        CB_EPD_Type.ItemsSource = New String() {"Black/White", "Black/White/Red"}
+        CB_FrameBuffer.ItemsSource = New String() {"None", "MCU RAM", "External SRAM"}
+        CB_EPD_COM.ItemsSource = New String() {"Hardware SPI", "Software SPI"}
+        CB_Busy_Idle.ItemsSource = New String() {"Low", "High"}
+        CB_SRAM_IC.ItemsSource = New String() {"23LC512", "23LC1024"}
+        CB_SRAM_COM.ItemsSource = New String() {"Hardware SPI", "Software SPI"}
+        CB_Font_Smooth.ItemsSource = New String() {"No", "Yes"}
+        CB_Font_SND.ItemsSource = FontFileNames("SND")
+        CB_Font_BDF.ItemsSource = FontFileNames("BDF")
+        ResetFontSnd()
+        ResetFontBdf()
+
+        ' Each assignment below runs the setting's handler once, which builds its line.
+        CB_MCU.SelectedIndex = 0
+        CB_EPD_IC.SelectedIndex = 0
+        TB_EPD_Width.Text = "122"
+        TB_EPD_Height.Text = "250"
+        TB_Width_Offset.Text = "0"
+        TB_Height_Offset.Text = "0"
+        CB_EPD_Type.SelectedIndex = 0
+        CB_FrameBuffer.SelectedIndex = 1
+        CB_EPD_COM.SelectedIndex = 0
+        TB_EPD_RST.Text = "PORTA.0"
+        TB_EPD_CS.Text = "PORTA.1"
+        TB_EPD_DC.Text = "PORTA.2"
+        TB_EPD_SDA.Text = "PORTC.5"
+        TB_EPD_SCL.Text = "PORTC.3"
+        TB_EPD_BUSY.Text = "PORTA.3"
+        CB_Busy_Idle.SelectedIndex = 0
+        CB_SRAM_IC.SelectedIndex = 0
+        CB_SRAM_COM.SelectedIndex = 0
+        TB_SRAM_CS.Text = "PORTB.0"
+        TB_SRAM_MOSI.Text = "PORTC.5"
+        TB_SRAM_MISO.Text = "PORTC.4"
+        TB_SRAM_SCLK.Text = "PORTC.3"
+        TB_SRAM_AddressSize.Text = "16"
+        CB_Font_Smooth.SelectedIndex = 0
+        ' DropDownClosed does not follow a selection made in code.
+        CB_Font_Smooth_DropDownHandle()
+        TB_Font_H_Space.Text = "0"
+        TB_Font_V_Space.Text = "0"
+        CB_Font_SND.SelectedIndex = 0
+        CB_Font_BDF.SelectedIndex = 0
+    End Sub
+
+    Private Function FontFileNames(kind As String) As List(Of String)
+        Dim names As New List(Of String) From {"None"}
+        Dim files As String() = IO.Directory.GetFiles(FontFolder(kind), "*.inc")
+        Array.Sort(files)
+        For Each file As String In files
+            names.Add(IO.Path.GetFileName(file))
+        Next
+        Return names
+    End Function
+
+    Private Function FontFolder(kind As String) As String
+        Return IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TftLib", "Fonts", kind)
+    End Function
+
+    ''' <summary>
+    ''' Builds the whole block from the settings' lines, in the library's order, and shows it.
+    ''' </summary>
+    Private Sub UpdateOutput()
+        TextBoxOutputText = "'=============== MCU ===================" & vbCrLf & CB_MCU_Text
+        TextBoxOutputText = TextBoxOutputText & "'=============== EPD ===================" & vbCrLf & CB_EPD_IC_Text & TB_EPD_Width_Text & TB_EPD_Height_Text & TB_Width_Offset_Text & TB_Height_Offset_Text & CB_EPD_Type_Text & CB_FrameBuffer_Text & CB_EPD_COM_Text
+        TextBoxOutputText = TextBoxOutputText & TB_EPD_RST_Text & TB_EPD_CS_Text & TB_EPD_DC_Text & TB_EPD_SDA_Text & TB_EPD_SCL_Text & TB_EPD_BUSY_Text & CB_Busy_Idle_Text
+        If CB_FrameBuffer.SelectedIndex = 2 Then
+            TextBoxOutputText = TextBoxOutputText & "'=============== SRAM ===================" & vbCrLf & CB_SRAM_IC_Text & CB_SRAM_COM_Text & TB_SRAM_CS_Text & TB_SRAM_MOSI_Text & TB_SRAM_MISO_Text & TB_SRAM_SCLK_Text & TB_SRAM_AddressSize_Text
+        End If
+        If SndFontUsed > 0 Then
+            TextBoxOutputText = TextBoxOutputText & CB_Font_SND_Text & CB_Font_Smooth_Text & TB_Font_V_Space_Text & TB_Font_H_Space_Text
+        End If
+        If BdfFontUsed > 0 Then
+            TextBoxOutputText = TextBoxOutputText & CB_Font_BDF_Text
+        End If
+        TextBoxOutputText = TextBoxOutputText & "'=============== INCLUDE ===================" & vbCrLf & MainIncludeText & CB_EPD_IC_Driver0_Text
+        If TftUsed = 1 Then
+            TextBoxOutputText = TextBoxOutputText & TftIncludeText
+        End If
+        If SndFontUsed > 0 Then
+            TextBoxOutputText = TextBoxOutputText & FontSndSystemIncludeText & String.Concat(SndFontFileNameArray)
+        End If
+        If BdfFontUsed > 0 Then
+            TextBoxOutputText = TextBoxOutputText & FontBdfSystemIncludeText & String.Concat(BdfFontFileNameArray)
+        End If
+        TB_Output.Text = TextBoxOutputText
+    End Sub
+
+    Private Sub CB_MCU_SelectionChanged(sender As Object, e As SelectionChangedEventArgs)
+        CB_MCU_SelectionChangedHandel()
+    End Sub
+
+    Public Sub CB_MCU_SelectionChangedHandel()
+        CB_MCU_Text = "$define MCU                  " & CB_MCU.SelectedItem & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub CB_EPD_IC_SelectionChangedHandle() Handles CB_EPD_IC.SelectionChanged
+        CB_EPD_IC_Text = "$define EPD_IC               " & CB_EPD_IC.SelectedItem & vbCrLf
+        CB_EPD_IC_Driver0_Text = "Include                      " & """" & "TftLib\Driver\" & CB_EPD_IC.SelectedItem & ".inc" & """" & vbCrLf
+        ' The font system includes are made for one IC, so they follow it.
+        If SndFontUsed > 0 Then
+            SetSndFontSystemIncludeIcSpecific()
+        End If
+        If BdfFontUsed > 0 Then
+            SetBdfFontSystemIncludeIcSpecific()
+        End If
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_EPD_Width_TextChangedHandle() Handles TB_EPD_Width.TextChanged
+        TB_EPD_Width_Text = "$define EPD_Width            " & TB_EPD_Width.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_EPD_Height_TextChangedHandle() Handles TB_EPD_Height.TextChanged
+        TB_EPD_Height_Text = "$define EPD_Height           " & TB_EPD_Height.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_Width_Offset_TextChangedHandle() Handles TB_Width_Offset.TextChanged
+        TB_Width_Offset_Text = "$define EPD_WidthOffset      " & TB_Width_Offset.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_Height_Offset_TextChangedHandle() Handles TB_Height_Offset.TextChanged
+        TB_Height_Offset_Text = "$define EPD_HeightOffset     " & TB_Height_Offset.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub CB_EPD_Type_SelectionChangedHandle() Handles CB_EPD_Type.SelectionChanged
+        CB_EPD_Type_Text = "$define EPD_Type             " & CB_EPD_Type.SelectedIndex & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    ''' <summary>
+    ''' Without a frame buffer the graphics part of the library (shapes and fonts) is not used, so
+    ''' the fonts are cleared. Only an external SRAM frame buffer needs the SRAM settings.
+    ''' </summary>
+    Public Sub CB_FrameBuffer_SelectionChangedHandle() Handles CB_FrameBuffer.SelectionChanged
+        CB_FrameBuffer_Text = "$define FrameBuffer          " & CB_FrameBuffer.SelectedIndex & vbCrLf
+        If CB_FrameBuffer.SelectedIndex = 0 Then
+            TftUsed = 0
+            ResetFontSnd()
+            ResetFontBdf()
+        Else
+            TftUsed = 1
+            TftIncludeText = "Include                      " & """" & "TftLib\TftLib.inc" & """" & vbCrLf
+        End If
+        StrikeSram(CB_FrameBuffer.SelectedIndex <> 2)
+        StrikeFonts(TftUsed = 0)
+        UpdateOutput()
+    End Sub
+
+    Public Sub CB_EPD_COM_SelectionChangedHandle() Handles CB_EPD_COM.SelectionChanged
+        CB_EPD_COM_Text = "$define EPD_COM              " & CB_EPD_COM.SelectedIndex & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_EPD_RST_TextChangedHandle() Handles TB_EPD_RST.TextChanged
+        TB_EPD_RST_Text = "$define EPD_RST              " & TB_EPD_RST.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_EPD_CS_TextChangedHandle() Handles TB_EPD_CS.TextChanged
+        TB_EPD_CS_Text = "$define EPD_CS               " & TB_EPD_CS.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_EPD_DC_TextChangedHandle() Handles TB_EPD_DC.TextChanged
+        TB_EPD_DC_Text = "$define EPD_DC               " & TB_EPD_DC.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_EPD_SDA_TextChangedHandle() Handles TB_EPD_SDA.TextChanged
+        TB_EPD_SDA_Text = "$define EPD_SDA              " & TB_EPD_SDA.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_EPD_SCL_TextChangedHandle() Handles TB_EPD_SCL.TextChanged
+        TB_EPD_SCL_Text = "$define EPD_SCL              " & TB_EPD_SCL.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_EPD_BUSY_TextChangedHandle() Handles TB_EPD_BUSY.TextChanged
+        TB_EPD_BUSY_Text = "$define EPD_BUSY             " & TB_EPD_BUSY.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub CB_Busy_Idle_SelectionChangedHandle() Handles CB_Busy_Idle.SelectionChanged
+        CB_Busy_Idle_Text = "$define EPD_BusyIdle         " & CB_Busy_Idle.SelectedIndex & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub CB_SRAM_IC_SelectionChangedHandle() Handles CB_SRAM_IC.SelectionChanged
+        CB_SRAM_IC_Text = "$define SRAM_IC              " & CB_SRAM_IC.SelectedItem & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub CB_SRAM_COM_SelectionChangedHandle() Handles CB_SRAM_COM.SelectionChanged
+        CB_SRAM_COM_Text = "$define SRAM_COM             " & CB_SRAM_COM.SelectedIndex & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_SRAM_CS_TextChangedHandle() Handles TB_SRAM_CS.TextChanged
+        TB_SRAM_CS_Text = "$define SRAM_CS              " & TB_SRAM_CS.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_SRAM_MOSI_TextChangedHandle() Handles TB_SRAM_MOSI.TextChanged
+        TB_SRAM_MOSI_Text = "$define SRAM_MOSI            " & TB_SRAM_MOSI.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_SRAM_MISO_TextChangedHandle() Handles TB_SRAM_MISO.TextChanged
+        TB_SRAM_MISO_Text = "$define SRAM_MISO            " & TB_SRAM_MISO.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_SRAM_SCLK_TextChangedHandle() Handles TB_SRAM_SCLK.TextChanged
+        TB_SRAM_SCLK_Text = "$define SRAM_SCLK            " & TB_SRAM_SCLK.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_SRAM_AddressSize_TextChangedHandle() Handles TB_SRAM_AddressSize.TextChanged
+        TB_SRAM_AddressSize_Text = "$define SRAM_AddressSize     " & TB_SRAM_AddressSize.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub CB_Font_Smooth_DropDownHandle() Handles CB_Font_Smooth.DropDownClosed
+        CB_Font_Smooth_Text = "$define FontSmooth           " & CB_Font_Smooth.SelectedIndex & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_Font_H_Space_TextChangedHandle() Handles TB_Font_H_Space.TextChanged
+        TB_Font_H_Space_Text = "$define FontMaxSpace         " & TB_Font_H_Space.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_Font_V_Space_TextChangedHandle() Handles TB_Font_V_Space.TextChanged
+        TB_Font_V_Space_Text = "$define FontMaxPixels        " & TB_Font_V_Space.Text & vbCrLf
+        UpdateOutput()
+    End Sub
 
 End Class
