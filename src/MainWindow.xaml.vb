@@ -269,6 +269,11 @@ Partial Public Class MainWindow
         CB_Busy_Idle.ItemsSource = New String() {"Low", "High"}
         CB_SRAM_IC.ItemsSource = New String() {"23LC512", "23LC1024"}
         CB_SRAM_COM.ItemsSource = New String() {"Hardware SPI", "Software SPI"}
+        CB_SD_Card.ItemsSource = New String() {"None", "SD Card"}
+        CB_SD_COM.ItemsSource = New String() {"Hardware SPI", "Software SPI"}
+        CB_SD_FAT.ItemsSource = New String() {"FAT", "RAW"}
+        CB_MEM_MAIN.ItemsSource = New String() {"None", "W25Q16", "W25Q32", "W25Q64"}
+        CB_MEM_COM.ItemsSource = New String() {"Hardware SPI", "Software SPI"}
         CB_Font_Smooth.ItemsSource = New String() {"No", "Yes"}
         CB_Font_SND.ItemsSource = FontFileNames("SND")
         CB_Font_BDF.ItemsSource = FontFileNames("BDF")
@@ -299,6 +304,24 @@ Partial Public Class MainWindow
         TB_SRAM_MISO.Text = "PORTC.4"
         TB_SRAM_SCLK.Text = "PORTC.3"
         TB_SRAM_AddressSize.Text = "16"
+        CB_SD_Card.SelectedIndex = 0
+        CB_SD_COM.SelectedIndex = 0
+        CB_SD_FAT.SelectedIndex = 0
+        TB_SD_CS.Text = "PORTB.1"
+        TB_SD_MOSI.Text = "PORTC.5"
+        TB_SD_MISO.Text = "PORTC.4"
+        TB_SD_SCLK.Text = "PORTC.3"
+        CB_MEM_MAIN.SelectedIndex = 0
+        CB_MEM_COM.SelectedIndex = 0
+        TB_MEM_CS.Text = "PORTB.2"
+        TB_MEM_MOSI.Text = "PORTC.5"
+        TB_MEM_MISO.Text = "PORTC.4"
+        TB_MEM_SCLK.Text = "PORTC.3"
+        TB_MEM_Page_Size.Text = "256"
+        TB_MEM_Sector_Size.Text = "4096"
+        TB_MEM_Sector_Count.Text = "512"
+        TB_MEM_File_Count.Text = "16"
+        TB_MEM_Write_Delay.Text = "5"
         CB_Font_Smooth.SelectedIndex = 0
         ' DropDownClosed does not follow a selection made in code.
         CB_Font_Smooth_DropDownHandle()
@@ -332,6 +355,13 @@ Partial Public Class MainWindow
         If CB_FrameBuffer.SelectedIndex = 2 Then
             TextBoxOutputText = TextBoxOutputText & "'=============== SRAM ===================" & vbCrLf & CB_SRAM_IC_Text & CB_SRAM_COM_Text & TB_SRAM_CS_Text & TB_SRAM_MOSI_Text & TB_SRAM_MISO_Text & TB_SRAM_SCLK_Text & TB_SRAM_AddressSize_Text
         End If
+        If CB_SD_Card.SelectedIndex > 0 Then
+            TextBoxOutputText = TextBoxOutputText & "'=============== SD ===================" & vbCrLf & CB_SD_Card_Text & CB_SD_COM_Text & CB_SD_FAT_Text & TB_SD_CS_Text & TB_SD_MOSI_Text & TB_SD_MISO_Text & TB_SD_SCLK_Text
+        End If
+        If CB_MEM_MAIN.SelectedIndex > 0 Then
+            TextBoxOutputText = TextBoxOutputText & "'=============== MEMORY ===================" & vbCrLf & CB_MEM_Text & CB_MEM_COM_Text & TB_MEM_CS_Text & TB_MEM_MOSI_Text & TB_MEM_MISO_Text & TB_MEM_SCLK_Text
+            TextBoxOutputText = TextBoxOutputText & TB_MEM_Page_Size_Text & TB_MEM_Sector_Size_Text & TB_MEM_Sector_Count_Text & TB_MEM_File_Count_Text & TB_MEM_Write_Delay_Text
+        End If
         If SndFontUsed > 0 Then
             TextBoxOutputText = TextBoxOutputText & CB_Font_SND_Text & CB_Font_Smooth_Text & TB_Font_V_Space_Text & TB_Font_H_Space_Text
         End If
@@ -341,6 +371,12 @@ Partial Public Class MainWindow
         TextBoxOutputText = TextBoxOutputText & "'=============== INCLUDE ===================" & vbCrLf & MainIncludeText & CB_EPD_IC_Driver0_Text
         If TftUsed = 1 Then
             TextBoxOutputText = TextBoxOutputText & TftIncludeText
+        End If
+        If CB_SD_Card.SelectedIndex > 0 Then
+            TextBoxOutputText = TextBoxOutputText & SdCardDeviceIncludeText & SdCardFatRawIncludeText
+        End If
+        If CB_MEM_MAIN.SelectedIndex > 0 Then
+            TextBoxOutputText = TextBoxOutputText & MemoryDeviceIncludeText
         End If
         If SndFontUsed > 0 Then
             TextBoxOutputText = TextBoxOutputText & FontSndSystemIncludeText & String.Concat(SndFontFileNameArray)
@@ -489,6 +525,103 @@ Partial Public Class MainWindow
 
     Public Sub TB_SRAM_AddressSize_TextChangedHandle() Handles TB_SRAM_AddressSize.TextChanged
         TB_SRAM_AddressSize_Text = "$define SRAM_AddressSize     " & TB_SRAM_AddressSize.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub CB_SD_Card_SelectionChangedHandle() Handles CB_SD_Card.SelectionChanged
+        CB_SD_Card_Text = "$define SD_Card              " & CB_SD_Card.SelectedIndex & vbCrLf
+        SdCardDeviceIncludeText = "Include                      " & """" & "TftLib\SD\SdCard.inc" & """" & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub CB_SD_COM_SelectionChangedHandle() Handles CB_SD_COM.SelectionChanged
+        CB_SD_COM_Text = "$define SD_COM               " & CB_SD_COM.SelectedIndex & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub CB_SD_FAT_SelectionChangedHandle() Handles CB_SD_FAT.SelectionChanged
+        CB_SD_FAT_Text = "$define SD_FAT               " & CB_SD_FAT.SelectedIndex & vbCrLf
+        If CB_SD_FAT.SelectedIndex = 0 Then
+            SdCardFatRawIncludeText = "Include                      " & """" & "TftLib\SD\Fat.inc" & """" & vbCrLf
+        Else
+            SdCardFatRawIncludeText = "Include                      " & """" & "TftLib\SD\Raw.inc" & """" & vbCrLf
+        End If
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_SD_CS_TextChangedHandle() Handles TB_SD_CS.TextChanged
+        TB_SD_CS_Text = "$define SD_CS                " & TB_SD_CS.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_SD_MOSI_TextChangedHandle() Handles TB_SD_MOSI.TextChanged
+        TB_SD_MOSI_Text = "$define SD_MOSI              " & TB_SD_MOSI.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_SD_MISO_TextChangedHandle() Handles TB_SD_MISO.TextChanged
+        TB_SD_MISO_Text = "$define SD_MISO              " & TB_SD_MISO.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_SD_SCLK_TextChangedHandle() Handles TB_SD_SCLK.TextChanged
+        TB_SD_SCLK_Text = "$define SD_SCLK              " & TB_SD_SCLK.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub CB_MEM_MAIN_SelectionChangedHandle() Handles CB_MEM_MAIN.SelectionChanged
+        CB_MEM_Text = "$define MEM_IC               " & CB_MEM_MAIN.SelectedItem & vbCrLf
+        MemoryDeviceIncludeText = "Include                      " & """" & "TftLib\Memory\" & CB_MEM_MAIN.SelectedItem & ".inc" & """" & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub CB_MEM_COM_SelectionChangedHandle() Handles CB_MEM_COM.SelectionChanged
+        CB_MEM_COM_Text = "$define MEM_COM              " & CB_MEM_COM.SelectedIndex & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_MEM_CS_TextChangedHandle() Handles TB_MEM_CS.TextChanged
+        TB_MEM_CS_Text = "$define MEM_CS               " & TB_MEM_CS.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_MEM_MOSI_TextChangedHandle() Handles TB_MEM_MOSI.TextChanged
+        TB_MEM_MOSI_Text = "$define MEM_MOSI             " & TB_MEM_MOSI.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_MEM_MISO_TextChangedHandle() Handles TB_MEM_MISO.TextChanged
+        TB_MEM_MISO_Text = "$define MEM_MISO             " & TB_MEM_MISO.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_MEM_SCLK_TextChangedHandle() Handles TB_MEM_SCLK.TextChanged
+        TB_MEM_SCLK_Text = "$define MEM_SCLK             " & TB_MEM_SCLK.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_MEM_Page_Size_TextChangedHandle() Handles TB_MEM_Page_Size.TextChanged
+        TB_MEM_Page_Size_Text = "$define MEM_PageSize         " & TB_MEM_Page_Size.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_MEM_Sector_Size_TextChangedHandle() Handles TB_MEM_Sector_Size.TextChanged
+        TB_MEM_Sector_Size_Text = "$define MEM_SectorSize       " & TB_MEM_Sector_Size.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_MEM_Sector_Count_TextChangedHandle() Handles TB_MEM_Sector_Count.TextChanged
+        TB_MEM_Sector_Count_Text = "$define MEM_SectorCount      " & TB_MEM_Sector_Count.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_MEM_File_Count_TextChangedHandle() Handles TB_MEM_File_Count.TextChanged
+        TB_MEM_File_Count_Text = "$define MEM_FileCount        " & TB_MEM_File_Count.Text & vbCrLf
+        UpdateOutput()
+    End Sub
+
+    Public Sub TB_MEM_Write_Delay_TextChangedHandle() Handles TB_MEM_Write_Delay.TextChanged
+        TB_MEM_Write_Delay_Text = "$define MEM_WriteDelay       " & TB_MEM_Write_Delay.Text & vbCrLf
         UpdateOutput()
     End Sub
 
