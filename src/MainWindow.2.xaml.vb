@@ -220,78 +220,10 @@ Partial Public Class MainWindow
                         CB_Font_SND.SelectedItem = filename
                         ' The combo selection is restored even when TftUsed is not 1, but no font
                         ' text is built in that case.
-                        If TftUsed = 1 Then
-                            ' Index 0 clears every SND font instead of toggling a single entry.
-                            If CB_Font_SND.SelectedIndex = 0 Then
-                                ResetFontSnd()
-                            Else
-                                ' Each include toggles its font: the first time it is seen the
-                                ' font is added, and a second include line for the same font in
-                                ' one profile removes it again.
-                                If (SndFontAddedArray(CB_Font_SND.SelectedIndex) = 0) Then
-                                    ' The header and the system include are written only for the
-                                    ' first SND font, while the count is still zero.
-                                    If SndFontUsed = 0 Then
-                                        CB_Font_SND_Text = "'=============== SND FONT ===================" & vbCrLf
-                                        CB_Font_SND_Text = CB_Font_SND_Text & "$define FontSNDUsed          1" & vbCrLf
-                                        SetSndFontSystemIncludeIcSpecific()
-                                    End If
-                                    GetSndFontMaxValues()
-                                    If (CB_Font_Smooth.SelectedIndex = 0) Then
-                                        CB_Font_Smooth_Text = "$define FontSmooth           0" & vbCrLf
-                                    Else
-                                        CB_Font_Smooth_Text = "$define FontSmooth           1" & vbCrLf
-                                    End If
-
-                                    ' The path is rebuilt with the TftLib prefix whatever folder
-                                    ' the profile line used. The padding lines the include up with
-                                    ' the $define columns.
-                                    SndFontFileNameArray(CB_Font_SND.SelectedIndex) = "Include                      " & """" & "TftLib\Fonts\SND\" & CB_Font_SND.SelectedItem & Chr(34) & vbCrLf
-
-                                    SndFontUsed = SndFontUsed + 1
-                                    SndFontAddedArray(CB_Font_SND.SelectedIndex) = 1
-                                Else
-                                    SndFontFileNameArray(CB_Font_SND.SelectedIndex) = ""
-                                    SndFontUsed = SndFontUsed - 1
-                                    SndFontAddedArray(CB_Font_SND.SelectedIndex) = 0
-                                    SndFontMaxHeightArray(CB_Font_SND.SelectedIndex) = 0
-                                    SndFontMaxWidthArray(CB_Font_SND.SelectedIndex) = 0
-                                    ' After a removal the limits are recomputed over the fonts
-                                    ' still added, because removed entries are zeroed. For heights
-                                    ' {0, 16, 24}, removing the 24 font gives 16, and with no
-                                    ' fonts left the result is 0.
-                                    SetSndFontMaxValues()
-                                End If
-
-                            End If
-
-                        End If
+                        AddFontSnd()
                     ElseIf type = "BDF" Then
                         CB_Font_BDF.SelectedItem = filename
-                        If TftUsed = 1 Then
-                            If CB_Font_BDF.SelectedIndex = 0 Then
-                                ResetFontBdf()
-                            Else
-                                If (BdfFontAddedArray(CB_Font_BDF.SelectedIndex) = 0) Then
-                                    ' The BDF branch sets no size limits or smoothing; it only
-                                    ' tracks the include and the count.
-                                    If BdfFontUsed = 0 Then
-                                        CB_Font_BDF_Text = "'=============== BDF FONT ===================" & vbCrLf
-                                        CB_Font_BDF_Text = CB_Font_BDF_Text & "$define FontBDFUsed          1" & vbCrLf
-                                        SetBdfFontSystemIncludeIcSpecific()
-                                    End If
-                                    BdfFontFileNameArray(CB_Font_BDF.SelectedIndex) = "Include                      " & """" & "TftLib\Fonts\BDF\" & CB_Font_BDF.SelectedItem & Chr(34) & vbCrLf
-                                    BdfFontUsed = BdfFontUsed + 1
-                                    BdfFontAddedArray(CB_Font_BDF.SelectedIndex) = 1
-                                Else
-                                    BdfFontFileNameArray(CB_Font_BDF.SelectedIndex) = ""
-                                    BdfFontUsed = BdfFontUsed - 1
-                                    BdfFontAddedArray(CB_Font_BDF.SelectedIndex) = 0
-                                End If
-
-                            End If
-
-                        End If
+                        AddFontBdf()
 
                     End If
                 End If
@@ -300,6 +232,102 @@ Partial Public Class MainWindow
 
     End Sub
 
+
+    ''' <summary>
+    ''' Adds the selected SND font, or removes it when it is added already; "None" clears every SND
+    ''' font. Opening a profile and the Add button both come here.
+    ''' </summary>
+    Private Sub AddFontSnd()
+        If TftUsed = 1 Then
+            ' Index 0 clears every SND font instead of toggling a single entry.
+            If CB_Font_SND.SelectedIndex = 0 Then
+                ResetFontSnd()
+            Else
+                ' Each include toggles its font: the first time it is seen the
+                ' font is added, and a second include line for the same font in
+                ' one profile removes it again.
+                If (SndFontAddedArray(CB_Font_SND.SelectedIndex) = 0) Then
+                    ' The header and the system include are written only for the
+                    ' first SND font, while the count is still zero.
+                    If SndFontUsed = 0 Then
+                        CB_Font_SND_Text = "'=============== SND FONT ===================" & vbCrLf
+                        CB_Font_SND_Text = CB_Font_SND_Text & "$define FontSNDUsed          1" & vbCrLf
+                        SetSndFontSystemIncludeIcSpecific()
+                    End If
+                    GetSndFontMaxValues()
+                    If (CB_Font_Smooth.SelectedIndex = 0) Then
+                        CB_Font_Smooth_Text = "$define FontSmooth           0" & vbCrLf
+                    Else
+                        CB_Font_Smooth_Text = "$define FontSmooth           1" & vbCrLf
+                    End If
+
+                    ' The path is rebuilt with the TftLib prefix whatever folder
+                    ' the profile line used. The padding lines the include up with
+                    ' the $define columns.
+                    SndFontFileNameArray(CB_Font_SND.SelectedIndex) = "Include                      " & """" & "TftLib\Fonts\SND\" & CB_Font_SND.SelectedItem & Chr(34) & vbCrLf
+
+                    SndFontUsed = SndFontUsed + 1
+                    SndFontAddedArray(CB_Font_SND.SelectedIndex) = 1
+                Else
+                    SndFontFileNameArray(CB_Font_SND.SelectedIndex) = ""
+                    SndFontUsed = SndFontUsed - 1
+                    SndFontAddedArray(CB_Font_SND.SelectedIndex) = 0
+                    SndFontMaxHeightArray(CB_Font_SND.SelectedIndex) = 0
+                    SndFontMaxWidthArray(CB_Font_SND.SelectedIndex) = 0
+                    ' After a removal the limits are recomputed over the fonts
+                    ' still added, because removed entries are zeroed. For heights
+                    ' {0, 16, 24}, removing the 24 font gives 16, and with no
+                    ' fonts left the result is 0.
+                    SetSndFontMaxValues()
+                End If
+
+            End If
+
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Adds the selected BDF font, or removes it when it is added already; "None" clears every BDF
+    ''' font.
+    ''' </summary>
+    Private Sub AddFontBdf()
+        If TftUsed = 1 Then
+            If CB_Font_BDF.SelectedIndex = 0 Then
+                ResetFontBdf()
+            Else
+                If (BdfFontAddedArray(CB_Font_BDF.SelectedIndex) = 0) Then
+                    ' The BDF branch sets no size limits or smoothing; it only
+                    ' tracks the include and the count.
+                    If BdfFontUsed = 0 Then
+                        CB_Font_BDF_Text = "'=============== BDF FONT ===================" & vbCrLf
+                        CB_Font_BDF_Text = CB_Font_BDF_Text & "$define FontBDFUsed          1" & vbCrLf
+                        SetBdfFontSystemIncludeIcSpecific()
+                    End If
+                    BdfFontFileNameArray(CB_Font_BDF.SelectedIndex) = "Include                      " & """" & "TftLib\Fonts\BDF\" & CB_Font_BDF.SelectedItem & Chr(34) & vbCrLf
+                    BdfFontUsed = BdfFontUsed + 1
+                    BdfFontAddedArray(CB_Font_BDF.SelectedIndex) = 1
+                Else
+                    BdfFontFileNameArray(CB_Font_BDF.SelectedIndex) = ""
+                    BdfFontUsed = BdfFontUsed - 1
+                    BdfFontAddedArray(CB_Font_BDF.SelectedIndex) = 0
+                End If
+
+            End If
+
+        End If
+    End Sub
+
+    Private Sub Button_Font_Add_SND_Click() Handles Button_Font_Add_SND.Click
+        AddFontSnd()
+        Button_Font_Add_SND.Content = FontAddCaption(CB_Font_SND, SndFontAddedArray)
+        UpdateOutput()
+    End Sub
+
+    Private Sub Button_Font_Add_BDF_Click() Handles Button_Font_Add_BDF.Click
+        AddFontBdf()
+        Button_Font_Add_BDF.Content = FontAddCaption(CB_Font_BDF, BdfFontAddedArray)
+        UpdateOutput()
+    End Sub
 
     Private Sub Button_Clipboard_Click(sender As Object, e As RoutedEventArgs) Handles Button_Clipboard.Click
         Clipboard.SetText(TB_Output.Text)
@@ -493,8 +521,49 @@ Partial Public Class MainWindow
         Return "Add"
     End Function
 
+    ''' <summary>
+    ''' Shows every glyph of the selected SND font in a new window, each font pixel as a square of
+    ''' PixelSize screen pixels, glyphs side by side in rows.
+    ''' </summary>
+    Private Sub ShowSndFontGlyphs()
+        Const PixelSize As Integer = 3
+        Const RowWidth As Integer = 200
+        If Not GlyphWindow Is Nothing Then
+            GlyphWindow.Close()
+        End If
+        Dim font As List(Of Integer()) = ReadSndFont(CB_Font_SND.SelectedItem)
+        Dim height As Integer = font(0)(0)
+        Dim bytesPerColumn As Integer = (height + 7) \ 8
+        Dim glyphCanvas As New Canvas With {.Background = Brushes.White, .Width = RowWidth * PixelSize}
+        Dim x As Integer = 0
+        Dim y As Integer = 0
+        For Each glyph As Integer() In font.Skip(1)
+            If x + glyph(0) > RowWidth Then
+                x = 0
+                y = y + height + 2
+            End If
+            For column As Integer = 0 To glyph(0) - 1
+                For row As Integer = 0 To height - 1
+                    If ((glyph(1 + column * bytesPerColumn + row \ 8) >> (row Mod 8)) And 1) = 1 Then
+                        Dim pixel As New Rectangle With {.Width = PixelSize, .Height = PixelSize, .Fill = Brushes.Black}
+                        Canvas.SetLeft(pixel, (x + column) * PixelSize)
+                        Canvas.SetTop(pixel, (y + row) * PixelSize)
+                        glyphCanvas.Children.Add(pixel)
+                    End If
+                Next
+            Next
+            x = x + glyph(0) + 2
+        Next
+        glyphCanvas.Height = (y + height) * PixelSize
+        GlyphWindow = New Window With {.Title = CB_Font_SND.SelectedItem, .Content = glyphCanvas, .SizeToContent = SizeToContent.WidthAndHeight}
+        GlyphWindow.Show()
+    End Sub
+
     Public Sub CB_Font_SND_SelectionHandle() Handles CB_Font_SND.SelectionChanged
         Button_Font_Add_SND.Content = FontAddCaption(CB_Font_SND, SndFontAddedArray)
+        If Cb_Preview.IsChecked = True AndAlso CB_Font_SND.SelectedIndex > 0 Then
+            ShowSndFontGlyphs()
+        End If
         UpdateOutput()
     End Sub
 
