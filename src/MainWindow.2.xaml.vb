@@ -239,10 +239,11 @@ Partial Public Class MainWindow
     ''' </summary>
     Private Sub AddFontSnd()
         If TftUsed = 1 Then
-            ' Index 0 clears every SND font instead of toggling a single entry.
+            ' Index 0 clears every SND font instead of toggling a single entry; with no
+            ' selection (a profile's font file missing from the list) nothing changes.
             If CB_Font_SND.SelectedIndex = 0 Then
                 ResetFontSnd()
-            Else
+            ElseIf CB_Font_SND.SelectedIndex > 0 Then
                 ' Each include toggles its font: the first time it is seen the
                 ' font is added, and a second include line for the same font in
                 ' one profile removes it again.
@@ -294,7 +295,7 @@ Partial Public Class MainWindow
         If TftUsed = 1 Then
             If CB_Font_BDF.SelectedIndex = 0 Then
                 ResetFontBdf()
-            Else
+            ElseIf CB_Font_BDF.SelectedIndex > 0 Then
                 If (BdfFontAddedArray(CB_Font_BDF.SelectedIndex) = 0) Then
                     ' The BDF branch sets no size limits or smoothing; it only
                     ' tracks the include and the count.
