@@ -3,7 +3,7 @@ Imports System.Text.RegularExpressions
 Imports Xunit
 
 ''' <summary>
-''' MainWindow.5.xaml.vb stands in for the XAML compiler's Connect, so the connection ids that the
+''' MainWindow.Connect.vb stands in for the XAML compiler's Connect, so the connection ids that the
 ''' compiler gives MainWindow.xaml must name the same fields, types and events, id for id.
 ''' </summary>
 Public Class LayoutTests
@@ -15,7 +15,7 @@ Public Class LayoutTests
             OrderByDescending(Function(file) System.IO.File.GetLastWriteTimeUtc(file)).FirstOrDefault()
         Assert.True(generated IsNot Nothing, "build src/EPDGraphicLib.vbproj first: no MainWindow.g.vb under src/obj")
 
-        Dim expected As List(Of String) = Connections(Path.Combine(source, "MainWindow.5.xaml.vb"))
+        Dim expected As List(Of String) = Connections(Path.Combine(source, "MainWindow.Connect.vb"))
         Assert.Equal(128, expected.Count)
         Assert.Equal(expected, Connections(generated))
     End Sub
@@ -37,7 +37,7 @@ Public Class LayoutTests
 
     Private Shared Function RepositoryRoot() As String
         Dim folder As New DirectoryInfo(AppContext.BaseDirectory)
-        Do Until System.IO.File.Exists(Path.Combine(folder.FullName, "src", "MainWindow.5.xaml.vb"))
+        Do Until System.IO.File.Exists(Path.Combine(folder.FullName, "src", "MainWindow.Connect.vb"))
             folder = folder.Parent
         Loop
         Return folder.FullName
