@@ -1,6 +1,3 @@
-Imports System.Runtime.CompilerServices
-Imports System.Windows.Threading
-
 Partial Public Class MainWindow
     Inherits System.Windows.Window
     Implements System.Windows.Markup.IComponentConnector

@@ -1,5 +1,3 @@
-Imports System.Windows.Controls
-
 Partial Public Class MainWindow
     Inherits System.Windows.Window
 

@@ -1,6 +1,4 @@
-Imports System.Collections.ObjectModel
 Imports System.ComponentModel
-Imports System.Runtime.InteropServices.WindowsRuntime
 Imports System.Text.RegularExpressions
 Imports System.Windows
 Imports System.Windows.Controls

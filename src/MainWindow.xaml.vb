@@ -1,6 +1,5 @@
 Imports System.Windows
 Imports System.Windows.Controls
-Imports Microsoft.Win32
 
 Partial Public Class MainWindow
     Inherits System.Windows.Window
