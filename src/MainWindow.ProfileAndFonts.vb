@@ -263,7 +263,7 @@ Partial Public Class MainWindow
                     ' The path is rebuilt with the TftLib prefix whatever folder
                     ' the profile line used. The padding lines the include up with
                     ' the $define columns.
-                    SndFontFileNameArray(CB_Font_SND.SelectedIndex) = "Include                      " & """" & "TftLib\Fonts\SND\" & CB_Font_SND.SelectedItem & Chr(34) & vbCrLf
+                    SndFontFileNameArray(CB_Font_SND.SelectedIndex) = "Include                      " & """" & "TftLib\Fonts\SND\" & CB_Font_SND.SelectedItem & """" & vbCrLf
 
                     SndFontUsed = SndFontUsed + 1
                     SndFontAddedArray(CB_Font_SND.SelectedIndex) = 1
@@ -302,7 +302,7 @@ Partial Public Class MainWindow
                         CB_Font_BDF_Text = CB_Font_BDF_Text & "$define FontBDFUsed          1" & vbCrLf
                         SetBdfFontSystemIncludeIcSpecific()
                     End If
-                    BdfFontFileNameArray(CB_Font_BDF.SelectedIndex) = "Include                      " & """" & "TftLib\Fonts\BDF\" & CB_Font_BDF.SelectedItem & Chr(34) & vbCrLf
+                    BdfFontFileNameArray(CB_Font_BDF.SelectedIndex) = "Include                      " & """" & "TftLib\Fonts\BDF\" & CB_Font_BDF.SelectedItem & """" & vbCrLf
                     BdfFontUsed = BdfFontUsed + 1
                     BdfFontAddedArray(CB_Font_BDF.SelectedIndex) = 1
                 Else
